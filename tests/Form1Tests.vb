@@ -16,9 +16,12 @@ Public Class Form1Tests
     ' Clicks a button of the form while a Timer answers each window that it opens: the save
     ' dialog gets fileName and Save, a message box OK. The answer is posted, since a Timer does
     ' not tick again while its own Tick handler waits in a modal window.
-    Private Shared Sub ClickAnswering(ByVal form As Form1, ByVal button As String, Optional ByVal fileName As String = "")
+    ' Returns how many windows were answered.
+    Private Shared Function ClickAnswering(ByVal form As Form1, ByVal button As String, Optional ByVal fileName As String = "") As Integer
+        Dim answered As New HashSet(Of Form)
         Dim answer As Action(Of Form) =
             Sub(window)
+                answered.Add(window)
                 Dim nameBox = AllControls(window).OfType(Of ComboBox).FirstOrDefault(Function(c) c.Text = "")
                 If window.Text <> "Save As" Then
                     AllControls(window).OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
@@ -36,7 +39,22 @@ Public Class Form1Tests
         timer.Start()
         CType(form.Controls(button), Button).PerformClick()
         timer.Dispose()
-    End Sub
+        Return answered.Count
+    End Function
+
+    ' Opens the stand-in's windows (see stubs/user32), checks a radio button and clicks GetList.
+    Private Shared Function GetList(ByVal form As Form1, ByVal radioButton As String, ByVal windows As String) As Integer
+        Dim path = IO.Path.GetTempFileName()
+        File.WriteAllText(path, windows)
+        Environment.SetEnvironmentVariable("USER32_WINDOWS", path)
+        CType(form.Controls(radioButton), RadioButton).Checked = True
+        GetList = ClickAnswering(form, "Button_GetList")
+        File.Delete(path)
+    End Function
+
+    Private Const TurfAndPocket As String =
+        "#32770|List of Turf Items" & vbLf & "  OK" & vbLf & "  List|Chair|Chair|Chair +|Lamp|Rug|Rug +" & vbLf &
+        "#32770|Get from Pocket" & vbLf & "  List|Apple|Key" & vbLf
 
     <Fact>
     Public Sub StartShowsTitleWithVersionAndIcon()
@@ -59,6 +77,39 @@ Public Class Form1Tests
         End Using
         Assert.Equal("Chair" & vbNewLine & "Lamp" & Environment.NewLine, File.ReadAllText(path))
         File.Delete(path)
+    End Sub
+
+    <Fact>
+    Public Sub GetListUngroupedShowsTheTurfEntriesOneALine()
+        Using form = ShownForm()
+            GetList(form, "RB_Ungrouped", TurfAndPocket)
+            Assert.Equal(Join({"Chair", "Chair", "Chair +", "Lamp", "Rug", "Rug +"}, vbNewLine), form.Controls("TextBox1").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GetListGroupedCountsRunsOfEqualEntriesIgnoringPlus()
+        Using form = ShownForm()
+            GetList(form, "RB_Grouped", TurfAndPocket)
+            Assert.Equal(Join({"Chair - (x3)", "Lamp", "Rug - (x2)"}, vbNewLine), form.Controls("TextBox1").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GetListPocketShowsThePocketEntries()
+        Using form = ShownForm()
+            GetList(form, "RB_Pocket", TurfAndPocket)
+            Assert.Equal("Apple" & vbNewLine & "Key", form.Controls("TextBox1").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GetListWithoutTheDialogShowsAnErrorAndKeepsTheText()
+        Using form = ShownForm()
+            form.Controls("TextBox1").Text = "kept"
+            Assert.Equal(1, GetList(form, "RB_Ungrouped", "#32770|Get from Pocket" & vbLf & "  List|Apple" & vbLf))
+            Assert.Equal("kept", form.Controls("TextBox1").Text)
+        End Using
     End Sub
 
 End Class
