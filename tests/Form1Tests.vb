@@ -79,27 +79,16 @@ Public Class Form1Tests
         File.Delete(path)
     End Sub
 
-    <Fact>
-    Public Sub GetListUngroupedShowsTheTurfEntriesOneALine()
+    ' Turf (Ungrouped) lists the turf entries one a line; Turf (Grouped) counts runs of equal
+    ' entries, one ending in " +" grouping with the plain one; Pocket reads the pocket dialog.
+    <Theory>
+    <InlineData("RB_Ungrouped", "Chair|Chair|Chair +|Lamp|Rug|Rug +")>
+    <InlineData("RB_Grouped", "Chair - (x3)|Lamp|Rug - (x2)")>
+    <InlineData("RB_Pocket", "Apple|Key")>
+    Public Sub GetListShowsTheChosenDialogsEntries(ByVal radioButton As String, ByVal lines As String)
         Using form = ShownForm()
-            GetList(form, "RB_Ungrouped", TurfAndPocket)
-            Assert.Equal(Join({"Chair", "Chair", "Chair +", "Lamp", "Rug", "Rug +"}, vbNewLine), form.Controls("TextBox1").Text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub GetListGroupedCountsRunsOfEqualEntriesIgnoringPlus()
-        Using form = ShownForm()
-            GetList(form, "RB_Grouped", TurfAndPocket)
-            Assert.Equal(Join({"Chair - (x3)", "Lamp", "Rug - (x2)"}, vbNewLine), form.Controls("TextBox1").Text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub GetListPocketShowsThePocketEntries()
-        Using form = ShownForm()
-            GetList(form, "RB_Pocket", TurfAndPocket)
-            Assert.Equal("Apple" & vbNewLine & "Key", form.Controls("TextBox1").Text)
+            GetList(form, radioButton, TurfAndPocket)
+            Assert.Equal(lines.Replace("|", vbNewLine), form.Controls("TextBox1").Text)
         End Using
     End Sub
 
