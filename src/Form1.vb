@@ -183,7 +183,7 @@ Partial Public Class Form1
     SetLastError:=True)> _
     Public Shared Function GetWindow( _
     ByVal hwnd As IntPtr, _
-    ByVal wCmd As Long) As IntPtr
+    ByVal wCmd As Integer) As IntPtr
     End Function
 
 

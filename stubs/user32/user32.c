@@ -88,7 +88,7 @@ int FindWindowA(const char *class_name, const char *window_name)
     return 0;
 }
 
-intptr_t GetWindow(intptr_t hwnd, long command)
+intptr_t GetWindow(intptr_t hwnd, unsigned int command)
 {
     struct window *w = window_of(hwnd);
     if (!w || (command != GW_CHILD && command != GW_HWNDNEXT))
