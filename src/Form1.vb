@@ -48,12 +48,12 @@ Partial Public Class Form1
             Dim i As Integer
             For i = 0 To ptrWindows.Length - 1
                 Dim ptrCurrent As IntPtr
-                Dim ptrText As String
+                Dim windowText As String
                 ptrCurrent = ptrWindows(i)
-                ptrText = GetWindowText(ptrCurrent)
+                windowText = GetWindowText(ptrCurrent)
                 ' Every child captioned "List" is read, and each read clears TextBox1 first, so
                 ' with several matches only the last one is shown.
-                If ptrText = "List" Then
+                If windowText = "List" Then
                     If RB_Grouped.Checked = True Then
                         GroupedList(ptrCurrent)
                     Else
