@@ -105,9 +105,9 @@ Partial Public Class Form1
             'Get Item to LastItem
             If Item <> Lastitem And Lastitem <> "XXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXX" Then
                 If Lastcount > 1 Then
-                    TextBox1.Text = TextBox1.Text & Lastitem.ToString & " - (x" & Lastcount.ToString & ")" & vbNewLine
+                    TextBox1.Text = TextBox1.Text & Lastitem & " - (x" & Lastcount.ToString & ")" & vbNewLine
                 Else
-                    TextBox1.Text = TextBox1.Text & Lastitem.ToString & vbNewLine
+                    TextBox1.Text = TextBox1.Text & Lastitem & vbNewLine
                 End If
                 Lastcount = 1
             Else
@@ -119,9 +119,9 @@ Partial Public Class Form1
         ' The last run is written without a trailing newline, matching the ungrouped output.
         If Lastitem <> "XXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXXX" Then
             If Lastcount > 1 Then
-                TextBox1.Text = TextBox1.Text & Lastitem.ToString & " - (x" & Lastcount.ToString & ")"
+                TextBox1.Text = TextBox1.Text & Lastitem & " - (x" & Lastcount.ToString & ")"
             Else
-                TextBox1.Text = TextBox1.Text & Lastitem.ToString
+                TextBox1.Text = TextBox1.Text & Lastitem
             End If
         End If
     End Function
@@ -160,7 +160,6 @@ Partial Public Class Form1
         Return pWindows
     End Function
     Public Function GetWindowText(ByVal WindowHandle As IntPtr) As String
-        Dim lResult As IntPtr
         Dim lLen As IntPtr
         lLen = SendMessage(WindowHandle, WM_GETTEXTLENGTH, IntPtr.Zero, IntPtr.Zero)
 
@@ -168,7 +167,7 @@ Partial Public Class Form1
         ' WM_GETTEXT counts the terminating null in its buffer size, so one is added to the text
         ' length.
         sMessage = New StringBuilder(lLen.ToInt32 + 1)
-        lResult = SendMessage(WindowHandle, WM_GETTEXT, lLen.ToInt32 + 1, sMessage)
+        SendMessage(WindowHandle, WM_GETTEXT, lLen.ToInt32 + 1, sMessage)
 
         Return sMessage.ToString
     End Function
